@@ -851,7 +851,7 @@ Public Class Form1
                     End Try
                     If My.Computer.FileSystem.DirectoryExists(hels64 + "\Mods") = CInt(True) Then
                         Try
-                            My.Computer.FileSystem.MoveDirectory(hels64 + "\Mods", "C:\TheSims3.Backup\Mods_S3")
+                            My.Computer.FileSystem.MoveDirectory(hels64 + "\Mods", "C:\TheSims3.Backup\Mods_HELS")
                         Catch
                             lb.Items.Add("ERROR: Could not move HELS64 Mods directory")
                         End Try
@@ -929,26 +929,31 @@ Public Class Form1
             On Error Resume Next
             For Each f As String In My.Computer.FileSystem.GetFiles(s3, FileIO.SearchOption.SearchAllSubDirectories, "aweconf.package")
                 lb.Items.Add(f)
+                My.Computer.FileSystem.DeleteFile(f)
             Next
             'awesome
             On Error Resume Next
             For Each f As String In My.Computer.FileSystem.GetFiles(wa, FileIO.SearchOption.SearchAllSubDirectories, "awesome.package")
                 lb.Items.Add(f)
+                My.Computer.FileSystem.DeleteFile(f)
             Next
             'aweconf
             On Error Resume Next
             For Each f As String In My.Computer.FileSystem.GetFiles(wa, FileIO.SearchOption.SearchAllSubDirectories, "aweconf.package")
                 lb.Items.Add(f)
+                My.Computer.FileSystem.DeleteFile(f)
             Next
             'aweconf
             On Error Resume Next
             For Each f As String In My.Computer.FileSystem.GetFiles(hels, FileIO.SearchOption.SearchAllSubDirectories, "aweconf.package")
                 lb.Items.Add(f)
+                My.Computer.FileSystem.DeleteFile(f)
             Next
             'awesome
             On Error Resume Next
             For Each f As String In My.Computer.FileSystem.GetFiles(hels, FileIO.SearchOption.SearchAllSubDirectories, "awesome.package")
                 lb.Items.Add(f)
+                My.Computer.FileSystem.DeleteFile(f)
             Next
 
         End If
@@ -985,11 +990,13 @@ Public Class Form1
             On Error Resume Next
             For Each f As String In My.Computer.FileSystem.GetFiles(hels64, FileIO.SearchOption.SearchAllSubDirectories, "aweconf.package")
                 lb.Items.Add(f)
+                My.Computer.FileSystem.DeleteFile(f)
             Next
             'awesome
             On Error Resume Next
             For Each f As String In My.Computer.FileSystem.GetFiles(hels64, FileIO.SearchOption.SearchAllSubDirectories, "awesome.package")
                 lb.Items.Add(f)
+                My.Computer.FileSystem.DeleteFile(f)
             Next
 
         End If

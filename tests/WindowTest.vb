@@ -10,9 +10,14 @@
 ''' </summary>
 Public MustInherit Class WindowTest
     Protected Shared ReadOnly Root As String = Environment.GetEnvironmentVariable("S3RU_TEST_ROOT")
+    Protected Shared ReadOnly Products As String() = {"The Sims 3", "The Sims 3 World Adventures", "The Sims 3 High-End Loft Stuff"}
 
     Protected Function Isolated(<Runtime.CompilerServices.CallerMemberName> Optional test As String = Nothing) As Boolean
-        If Root IsNot Nothing Then Return True
+        If Root IsNot Nothing Then
+            ' The runner sets the current folder to the test assembly's; drive C lives in the working folder.
+            Environment.CurrentDirectory = Path.Combine(Root, "work")
+            Return True
+        End If
         Dim folder = Path.Combine(Path.GetTempPath(), "s3ru-" & Path.GetRandomFileName())
         Dim stubs = Path.GetDirectoryName(New Uri(GetType(WindowTest).Assembly.CodeBase).LocalPath)
         Do Until Directory.Exists(Path.Combine(stubs, "stubs"))
@@ -26,14 +31,13 @@ Public MustInherit Class WindowTest
         child.EnvironmentVariables("HOME") = Path.Combine(folder, "home")
         child.EnvironmentVariables("TMPDIR") = Path.Combine(folder, "tmp")
         child.EnvironmentVariables("MONO_REGISTRY_PATH") = Path.Combine(folder, "registry")
-        child.WorkingDirectory = Path.Combine(folder, "work")
         For Each part In {"home", "tmp", "work"}
             Directory.CreateDirectory(Path.Combine(folder, part))
         Next
         Dim install As New ProcessStartInfo(Path.Combine(stubs, "install-game"), """" & Path.Combine(folder, "game") & """") With {.UseShellExecute = False}
         install.EnvironmentVariables("MONO_REGISTRY_PATH") = child.EnvironmentVariables("MONO_REGISTRY_PATH")
         Process.Start(install).WaitForExit()
-        Process.Start(New ProcessStartInfo(Path.Combine(stubs, "drive-c")) With {.UseShellExecute = False, .WorkingDirectory = child.WorkingDirectory}).WaitForExit()
+        Process.Start(New ProcessStartInfo(Path.Combine(stubs, "drive-c")) With {.UseShellExecute = False, .WorkingDirectory = Path.Combine(folder, "work")}).WaitForExit()
         Using run = Process.Start(child)
             Dim output = run.StandardOutput.ReadToEnd()
             run.WaitForExit()
@@ -114,6 +118,11 @@ Public MustInherit Class WindowTest
     ''' <summary>The lines under a "====BEGIN ...====" header, up to the next one.</summary>
     Protected Function Section(header As String) As List(Of String)
         Return Lines.SkipWhile(Function(line) line <> "====BEGIN " & header & "====").Skip(1).TakeWhile(Function(line) Not line.StartsWith("====")).ToList()
+    End Function
+
+    ''' <summary>The path of a stand-in game program, as it records being started.</summary>
+    Protected Function Program(product As String, name As String) As String
+        Return Path.Combine(Install(product), "game", "bin", name)
     End Function
 
     ''' <summary>The stand-in game programs started so far, each as the path it was started from.</summary>

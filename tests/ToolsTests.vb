@@ -1,0 +1,141 @@
+''' <summary>The Tools menu.</summary>
+Public Class ToolsTests
+    Inherits WindowTest
+
+    ''' <summary>Lays out the caches in the game's user folder, with its Thumbnails folder as the game makes it.</summary>
+    Private Function Caches() As String()
+        Return {Touch(Path.Combine(Documents, "scriptCache.package")), Touch(Path.Combine(Documents, "simCompositorCache.package")),
+                Touch(Path.Combine(Documents, "compositorCache.package")), Touch(Path.Combine(Documents, "CASPartCache.package")),
+                Path.GetDirectoryName(Touch(Path.Combine(Documents, "WorldCaches", "world.nhd"))),
+                Touch(Path.Combine(Documents, "Thumbnails", "CASThumbnails.package")), Touch(Path.Combine(Documents, "Thumbnails", "ObjectThumbnails.package"))}
+    End Function
+
+    ''' <summary>Points the Wow6432Node values at the stand-in installs and opens the window with btn64 checked, as on 64-bit Windows.</summary>
+    Private Sub OpenAs64Bit()
+        For Each product In Products
+            Microsoft.Win32.Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Wow6432Node\Sims\" & product, "Install Dir", Install(product))
+        Next
+        Open()
+        Main.btn64.Checked = True
+    End Sub
+
+    Private Function ModsOf(product As String) As String
+        Return Path.Combine(Install(product), "Mods")
+    End Function
+
+    <Fact>
+    Public Sub ClearCachesDeletesEachCache()
+        If Not Isolated() Then Return
+        Dim files = Caches()
+        Open()
+        Main.CleToolStripMenuItem.PerformClick()
+        Assert.Equal({"Initialize cache cleaner", "The following files have been deleted:"}.Concat(files).Concat({"...", "The operation completed successfully!"}), Lines)
+        Assert.All(files, Sub(file) Assert.False(IO.File.Exists(file) OrElse Directory.Exists(file), file))
+    End Sub
+
+    <Fact>
+    Public Sub CleanPatchGameMovesTheModsAsideAndOpensTheLauncher()
+        If Not Isolated() Then Return
+        Dim files = Caches()
+        Touch(Path.Combine(Documents, "Saves", "a.sims3"))
+        For Each product In Products
+            Touch(Path.Combine(ModsOf(product), product & ".package"))
+        Next
+        Open()
+        Assert.Equal({"The process completed successfully!"}, Answering(AddressOf Main.CleanPatchGameToolStripMenuItem.PerformClick))
+        Assert.Equal({"Initializing clean patch process...", "Initialize cache cleaner"}, Lines.Take(2))
+        Assert.DoesNotContain(Lines, Function(line) line.StartsWith("ERROR") OrElse line.StartsWith("FAILED"))
+        Assert.All(files, Sub(file) Assert.False(IO.File.Exists(file) OrElse Directory.Exists(file), file))
+        For Each moved In {"Mods_S3", "Mods_WA", "Mods_HELS"}.Zip(Products, Function(folder, product) Path.Combine(Backup(folder), product & ".package"))
+            Assert.True(IO.File.Exists(moved), moved)
+        Next
+        Assert.All(Products, Sub(product) Assert.False(Directory.Exists(ModsOf(product))))
+        Assert.True(IO.File.Exists(Path.Combine(Backup("UserData"), "Saves", "a.sims3")))
+        Assert.Equal({Program(Products(2), "S3Launcher.exe")}, Started(1))
+        Main.CleToolStripMenuItem.PerformClick()
+        Assert.Equal("Initialize cache cleaner", Lines(0))
+    End Sub
+
+    <Fact>
+    Public Sub CleanPatchGameOn64BitMovesTheHighEndLoftStuffModsToModsHels()
+        If Not Isolated() Then Return
+        Dim hels = Touch(Path.Combine(ModsOf(Products(2)), "hels.package"))
+        Caches()
+        OpenAs64Bit()
+        Answering(AddressOf Main.CleanPatchGameToolStripMenuItem.PerformClick)
+        Assert.DoesNotContain("ERROR: Could not move HELS64 Mods directory", Lines)
+        Assert.True(IO.File.Exists(Path.Combine(Backup("Mods_HELS"), "hels.package")))
+        Assert.False(IO.File.Exists(hels))
+    End Sub
+
+    Private Sub DeleteAwesomewareRemovesWhatItLists(sixtyFourBit As Boolean)
+        Dim files = Products.SelectMany(Function(product) {Touch(Path.Combine(ModsOf(product), "awesome.package")), Touch(Path.Combine(ModsOf(product), "aweconf.package"))}).ToList()
+        If sixtyFourBit Then OpenAs64Bit() Else Open()
+        Main.DeleteAwesomewareToolStripMenuItem.PerformClick()
+        Assert.Equal("Found and removed the following files:", Lines(1))
+        Assert.Equal(files.OrderBy(Function(file) file), Lines.Skip(2).Take(6).OrderBy(Function(file) file))
+        Assert.All(files, Sub(file) Assert.False(IO.File.Exists(file), file))
+        Assert.Equal("Completed search for Awesomemod files. All listed files have been removed!", Lines.Last())
+    End Sub
+
+    <Fact>
+    Public Sub DeleteAwesomewareRemovesWhatItLists()
+        If Not Isolated() Then Return
+        DeleteAwesomewareRemovesWhatItLists(False)
+    End Sub
+
+    <Fact>
+    Public Sub DeleteAwesomewareOn64BitRemovesWhatItLists()
+        If Not Isolated() Then Return
+        DeleteAwesomewareRemovesWhatItLists(True)
+    End Sub
+
+    <Fact>
+    Public Sub CreateNewUserdataSetsTheOldOneAsideAndOpensTheLauncher()
+        If Not Isolated() Then Return
+        Touch(Path.Combine(Documents, "Saves", "a.sims3"))
+        Open()
+        Main.CreateNewUserdataToolStripMenuItem.PerformClick()
+        Assert.Equal("Success!", Lines(2))
+        Assert.False(Directory.Exists(Documents))
+        Assert.True(IO.File.Exists(Path.Combine(Documents & " (OLD)", "Saves", "a.sims3")))
+        Assert.Equal({Program(Products(2), "S3Launcher.exe")}, Started(1))
+    End Sub
+
+    <Fact>
+    Public Sub CreateNewUserdataWithoutUserdataFails()
+        If Not Isolated() Then Return
+        Open()
+        Main.CreateNewUserdataToolStripMenuItem.PerformClick()
+        Assert.Equal({"Failed", "Could not locate UserData, this can occur on non-English installations"}, Lines.Skip(2))
+    End Sub
+
+    <Fact>
+    Public Sub NormalModeEnablesTheModsAndStartsTheFirstGameFound()
+        If Not Isolated() Then Return
+        For Each product In Products
+            Directory.Move(ModsOf(product), ModsOf(product) & "_Disabled")
+        Next
+        IO.File.Delete(Program(Products(2), "TS3.exe"))
+        Open()
+        Main.LaunchTS3ToolStripMenuItem.PerformClick()
+        Assert.All(Products, Sub(product) Assert.True(Directory.Exists(ModsOf(product)) AndAlso Not Directory.Exists(ModsOf(product) & "_Disabled")))
+        Assert.Equal({Program(Products(1), "TS3.exe")}, Started(1))
+    End Sub
+
+    <Fact>
+    Public Sub SafeModeDisablesTheModsUntilNormalMode()
+        If Not Isolated() Then Return
+        Dim files = Caches()
+        Open()
+        Assert.Equal({"Your Mod folders have been renamed to ""Mods_Disabled,"" Run The Sims 3 Normally from the S3RU menu to re-enable your mods. The Sims 3 will now run in safe mode."},
+                     Answering(AddressOf Main.SafeModeToolStripMenuItem.PerformClick))
+        Assert.Equal({"All components loaded successfully", "Attempting to run TS3 in 'Safe Mode'", "Initialize cache cleaner"}, Lines.Take(3))
+        Assert.All(files, Sub(file) Assert.False(IO.File.Exists(file) OrElse Directory.Exists(file), file))
+        Assert.All(Products, Sub(product) Assert.True(Directory.Exists(ModsOf(product) & "_Disabled") AndAlso Not Directory.Exists(ModsOf(product))))
+        Assert.Equal({Program(Products(2), "TS3.exe")}, Started(1))
+        Main.LaunchTS3ToolStripMenuItem.PerformClick()
+        Assert.All(Products, Sub(product) Assert.True(Directory.Exists(ModsOf(product))))
+        Assert.Equal(2, Started(2).Count)
+    End Sub
+End Class
