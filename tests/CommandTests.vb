@@ -70,6 +70,20 @@ Public Class CommandTests
     End Sub
 
     <Fact>
+    Public Sub SaveLogAndClearLogTakeTheChecklistWhenItShows()
+        If Not Isolated() Then Return
+        Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.Desktop))
+        Dim disabled = Touch(Path.Combine(ModsOf(Products(0)), "x.package.disabled"))
+        Open()
+        Main.KnownBadPackagesToolStripMenuItem.PerformClick()
+        Answering(AddressOf Main.SaveLogToolStripMenuItem.PerformClick)
+        Assert.Equal({disabled}, IO.File.ReadAllLines(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Desktop), "TS3LOG.txt")))
+        Main.ClearLogToolStripMenuItem.PerformClick()
+        Assert.Empty(Main.lbc.Items)
+        Assert.Equal({"All components loaded successfully"}, Lines)
+    End Sub
+
+    <Fact>
     Public Sub ExitClosesTheWindow()
         If Not Isolated() Then Return
         Open()

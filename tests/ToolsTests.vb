@@ -19,9 +19,9 @@ Public Class ToolsTests
         Main.btn64.Checked = True
     End Sub
 
-    Private Function ModsOf(product As String) As String
-        Return Path.Combine(Install(product), "Mods")
-    End Function
+    Private Shared Sub AssertGone(paths As IEnumerable(Of String))
+        Assert.All(paths, Sub(gone) Assert.False(IO.File.Exists(gone) OrElse Directory.Exists(gone), gone))
+    End Sub
 
     <Fact>
     Public Sub ClearCachesDeletesEachCache()
@@ -30,7 +30,7 @@ Public Class ToolsTests
         Open()
         Main.CleToolStripMenuItem.PerformClick()
         Assert.Equal({"Initialize cache cleaner", "The following files have been deleted:"}.Concat(files).Concat({"...", "The operation completed successfully!"}), Lines)
-        Assert.All(files, Sub(file) Assert.False(IO.File.Exists(file) OrElse Directory.Exists(file), file))
+        AssertGone(files)
     End Sub
 
     <Fact>
@@ -45,7 +45,7 @@ Public Class ToolsTests
         Assert.Equal({"The process completed successfully!"}, Answering(AddressOf Main.CleanPatchGameToolStripMenuItem.PerformClick))
         Assert.Equal({"Initializing clean patch process...", "Initialize cache cleaner"}, Lines.Take(2))
         Assert.DoesNotContain(Lines, Function(line) line.StartsWith("ERROR") OrElse line.StartsWith("FAILED"))
-        Assert.All(files, Sub(file) Assert.False(IO.File.Exists(file) OrElse Directory.Exists(file), file))
+        AssertGone(files)
         For Each moved In {"Mods_S3", "Mods_WA", "Mods_HELS"}.Zip(Products, Function(folder, product) Path.Combine(Backup(folder), product & ".package"))
             Assert.True(IO.File.Exists(moved), moved)
         Next
@@ -74,7 +74,7 @@ Public Class ToolsTests
         Main.DeleteAwesomewareToolStripMenuItem.PerformClick()
         Assert.Equal("Found and removed the following files:", Lines(1))
         Assert.Equal(files.OrderBy(Function(file) file), Lines.Skip(2).Take(6).OrderBy(Function(file) file))
-        Assert.All(files, Sub(file) Assert.False(IO.File.Exists(file), file))
+        AssertGone(files)
         Assert.Equal("Completed search for Awesomemod files. All listed files have been removed!", Lines.Last())
     End Sub
 
@@ -131,7 +131,7 @@ Public Class ToolsTests
         Assert.Equal({"Your Mod folders have been renamed to ""Mods_Disabled,"" Run The Sims 3 Normally from the S3RU menu to re-enable your mods. The Sims 3 will now run in safe mode."},
                      Answering(AddressOf Main.SafeModeToolStripMenuItem.PerformClick))
         Assert.Equal({"All components loaded successfully", "Attempting to run TS3 in 'Safe Mode'", "Initialize cache cleaner"}, Lines.Take(3))
-        Assert.All(files, Sub(file) Assert.False(IO.File.Exists(file) OrElse Directory.Exists(file), file))
+        AssertGone(files)
         Assert.All(Products, Sub(product) Assert.True(Directory.Exists(ModsOf(product) & "_Disabled") AndAlso Not Directory.Exists(ModsOf(product))))
         Assert.Equal({Program(Products(2), "TS3.exe")}, Started(1))
         Main.LaunchTS3ToolStripMenuItem.PerformClick()

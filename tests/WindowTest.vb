@@ -70,6 +70,10 @@ Public MustInherit Class WindowTest
         Return Path.Combine(Root, "game", product)
     End Function
 
+    Protected Function ModsOf(product As String) As String
+        Return Path.Combine(Install(product), "Mods")
+    End Function
+
     ''' <summary>Drive C's folder under Mono: ./C:/TheSims3.Backup/... of the working folder.</summary>
     Protected Function Backup(folder As String) As String
         Return Path.Combine(Environment.CurrentDirectory, "C:", "TheSims3.Backup", folder)
