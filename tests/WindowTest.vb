@@ -41,6 +41,7 @@ Public MustInherit Class WindowTest
         Using run = Process.Start(child)
             Dim output = run.StandardOutput.ReadToEnd()
             run.WaitForExit()
+            Process.Start("rm", "-rf """ & folder & """").WaitForExit()
             Assert.True(output.Contains("Total: 1, Errors: 0, Failed: 0"), output)
         End Using
         Return False
