@@ -51,14 +51,21 @@ Public Class CommandTests
         Assert.Equal({"   "}, Section("HARDWARE/SETTINGS SPECIFICATIONS"))
     End Sub
 
+    ''' <summary>Desktop\TS3LOG.txt, with the Desktop made as Windows has it.</summary>
+    Private Shared Function SavedLog() As String
+        Dim desktop = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
+        Directory.CreateDirectory(desktop)
+        Return Path.Combine(desktop, "TS3LOG.txt")
+    End Function
+
     <Fact>
     Public Sub SaveLogWritesTheListToTheDesktop()
         If Not Isolated() Then Return
-        Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.Desktop))
+        Dim saved = SavedLog()
         Open()
         Main.AboutToolStripMenuItem.PerformClick()
         Assert.Equal({"Your Logfile Has Been Saved To The Desktop"}, Answering(AddressOf Main.SaveLogToolStripMenuItem.PerformClick))
-        Assert.Equal(Lines, IO.File.ReadAllLines(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Desktop), "TS3LOG.txt")))
+        Assert.Equal(Lines, IO.File.ReadAllLines(saved))
     End Sub
 
     <Fact>
@@ -72,12 +79,12 @@ Public Class CommandTests
     <Fact>
     Public Sub SaveLogAndClearLogTakeTheChecklistWhenItShows()
         If Not Isolated() Then Return
-        Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.Desktop))
         Dim disabled = Touch(Path.Combine(ModsOf(Products(0)), "x.package.disabled"))
         Open()
         Main.KnownBadPackagesToolStripMenuItem.PerformClick()
+        Dim saved = SavedLog()
         Answering(AddressOf Main.SaveLogToolStripMenuItem.PerformClick)
-        Assert.Equal({disabled}, IO.File.ReadAllLines(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Desktop), "TS3LOG.txt")))
+        Assert.Equal({disabled}, IO.File.ReadAllLines(saved))
         Main.ClearLogToolStripMenuItem.PerformClick()
         Assert.Empty(Main.lbc.Items)
         Assert.Equal({"All components loaded successfully"}, Lines)
