@@ -19,14 +19,15 @@ Public MustInherit Class WindowTest
             Return True
         End If
         Dim folder = Path.Combine(Path.GetTempPath(), "s3ru-" & Path.GetRandomFileName())
-        Dim stubs = Path.GetDirectoryName(New Uri(GetType(WindowTest).Assembly.CodeBase).LocalPath)
+        Dim assembly = New Uri(GetType(WindowTest).Assembly.CodeBase).LocalPath
+        Dim stubs = Path.GetDirectoryName(assembly)
         Do Until Directory.Exists(Path.Combine(stubs, "stubs"))
             stubs = Path.GetDirectoryName(stubs)
         Loop
         stubs = Path.Combine(stubs, "stubs")
         Dim child As New ProcessStartInfo("mono") With {.UseShellExecute = False, .RedirectStandardOutput = True}
         child.Arguments = String.Format("""{0}"" ""{1}"" -nologo -noshadow -method ""{2}.{3}""",
-            Environment.GetCommandLineArgs()(0), New Uri(GetType(WindowTest).Assembly.CodeBase).LocalPath, Me.GetType().FullName, test)
+            Environment.GetCommandLineArgs()(0), assembly, Me.GetType().FullName, test)
         child.EnvironmentVariables("S3RU_TEST_ROOT") = folder
         child.EnvironmentVariables("HOME") = Path.Combine(folder, "home")
         child.EnvironmentVariables("TMPDIR") = Path.Combine(folder, "tmp")
