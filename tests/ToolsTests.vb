@@ -57,6 +57,21 @@ Public Class ToolsTests
     End Sub
 
     <Fact>
+    Public Sub CleanPatchGameOverAnEarlierBackupReplacesIt()
+        If Not Isolated() Then Return
+        Caches()
+        Dim package = Touch(Path.Combine(ModsOf(Products(0)), "a.package"), "first")
+        Open()
+        Main.ModsToolStripMenuItem.PerformClick()
+        Touch(package, "second")
+        Answering(AddressOf Main.CleanPatchGameToolStripMenuItem.PerformClick)
+        Assert.Contains("Directory: C:\TheSims3.backup exists... deleting", Lines)
+        Assert.DoesNotContain(Lines, Function(line) line.StartsWith("ERROR"))
+        Assert.Equal({"second"}, IO.File.ReadAllLines(Path.Combine(Backup("Mods_S3"), "a.package")))
+        Assert.All(Products, Sub(product) Assert.False(Directory.Exists(ModsOf(product))))
+    End Sub
+
+    <Fact>
     Public Sub CleanPatchGameOn64BitMovesTheHighEndLoftStuffModsToModsHels()
         If Not Isolated() Then Return
         Dim hels = Touch(Path.Combine(ModsOf(Products(2)), "hels.package"))
