@@ -347,33 +347,33 @@ Public Class Form1
                 End While
                 sr.Close()
             End If
-            If btn64.Checked = True Then
-                If My.Computer.FileSystem.FileExists(wa64 + "\Caches\TCC_Version.txt") = -1 Then
-                    sr = New System.IO.StreamReader(wa64 + "\Caches\TCC_Version.txt")
-                    While sr.Peek > -1
-                        lb.Items.Add(sr.ReadLine())
-                    End While
-                    sr.Close()
-                End If
+        End If
+        If btn64.Checked = True Then
+            If My.Computer.FileSystem.FileExists(wa64 + "\Caches\TCC_Version.txt") = -1 Then
+                sr = New System.IO.StreamReader(wa64 + "\Caches\TCC_Version.txt")
+                While sr.Peek > -1
+                    lb.Items.Add(sr.ReadLine())
+                End While
+                sr.Close()
             End If
+        End If
 
-            If btn32.Checked = True Then
-                If My.Computer.FileSystem.FileExists(wa + "\Game\Bin\skuversion.txt") = -1 Then
-                    sr = New System.IO.StreamReader(wa + "\Game\Bin\skuversion.txt")
-                    While sr.Peek > -1
-                        lb.Items.Add(sr.ReadLine())
-                    End While
-                    sr.Close()
-                End If
-                If btn64.Checked = True Then
-                    If My.Computer.FileSystem.FileExists(wa64 + "\Game\Bin\skuversion.txt") = -1 Then
-                        sr = New System.IO.StreamReader(wa64 + "\Game\Bin\skuversion.txt")
-                        While sr.Peek > -1
-                            lb.Items.Add(sr.ReadLine())
-                        End While
-                        sr.Close()
-                    End If
-                End If
+        If btn32.Checked = True Then
+            If My.Computer.FileSystem.FileExists(wa + "\Game\Bin\skuversion.txt") = -1 Then
+                sr = New System.IO.StreamReader(wa + "\Game\Bin\skuversion.txt")
+                While sr.Peek > -1
+                    lb.Items.Add(sr.ReadLine())
+                End While
+                sr.Close()
+            End If
+        End If
+        If btn64.Checked = True Then
+            If My.Computer.FileSystem.FileExists(wa64 + "\Game\Bin\skuversion.txt") = -1 Then
+                sr = New System.IO.StreamReader(wa64 + "\Game\Bin\skuversion.txt")
+                While sr.Peek > -1
+                    lb.Items.Add(sr.ReadLine())
+                End While
+                sr.Close()
             End If
         End If
 
@@ -385,14 +385,14 @@ Public Class Form1
                 End While
                 sr.Close()
             End If
-            If btn64.Checked = True Then
-                If My.Computer.FileSystem.FileExists(hels64 + "\Game\Bin\skuversion.txt") = -1 Then
-                    sr = New System.IO.StreamReader(hels64 + "\Game\Bin\skuversion.txt")
-                    While sr.Peek > -1
-                        lb.Items.Add(sr.ReadLine())
-                    End While
-                    sr.Close()
-                End If
+        End If
+        If btn64.Checked = True Then
+            If My.Computer.FileSystem.FileExists(hels64 + "\Game\Bin\skuversion.txt") = -1 Then
+                sr = New System.IO.StreamReader(hels64 + "\Game\Bin\skuversion.txt")
+                While sr.Peek > -1
+                    lb.Items.Add(sr.ReadLine())
+                End While
+                sr.Close()
             End If
         End If
 
@@ -782,22 +782,9 @@ Public Class Form1
         'end user notified of what is happening via gui
         'creates a backup directory for the sims 3 folder
 
-        'Delete to insure directory is removed so we can copy mods to it fresh.
-        If My.Computer.FileSystem.DirectoryExists("C:\TheSims3.backup") Then
-            ' The old backup is cleared first so the moves below can succeed, because
-            ' MoveDirectory throws when the target folder already exists. If this delete fails,
-            ' the moves may fail too and show ERROR lines.
-            lb.Items.Add("Directory: C:\TheSims3.backup exists... deleting")
-            Try
-                My.Computer.FileSystem.DeleteDirectory("C:\TheSims3.backup", FileIO.DeleteDirectoryOption.DeleteAllContents)
-            Catch
-                lb.Items.Add("ERROR: Could not delete C:\TheSims3.backup")
-            End Try
-        End If
-
         lb.Items.Add("Creating mods backup directories...")
-        ' Windows paths ignore case, so "TheSims3.Backup" here is the same folder as
-        ' "TheSims3.backup" above. CreateDirectory does nothing if the folder already exists.
+        ' CreateDirectory does nothing if the folder already exists. An earlier backup is kept: each
+        ' move below replaces only the backup of a Mods folder that is there to take its place.
         My.Computer.FileSystem.CreateDirectory("C:\TheSims3.Backup")
         My.Computer.FileSystem.CreateDirectory("C:\TheSims3.Backup\Mods")
         lb.Items.Add("Success!")
@@ -806,59 +793,61 @@ Public Class Form1
         'add check for directories in HEL and WA - if not present does not have it installed so skips it
         lb.Items.Add("Moving mods...")
         If btn32.Checked = True Then
-            ' The base game and HELS moves are nested inside this test, so they are tried only
-            ' when the WA Mods folder exists. The FAILED line appears when the WA and base game
-            ' Mods folders were present but HELS had none.
+            ' Each Mods folder is moved on its own, whichever of the others exist.
             If My.Computer.FileSystem.DirectoryExists(wa + "\Mods") = CInt(True) Then
                 Try
                     ' MoveDirectory takes the whole Mods folder out of the install. The game then
-                    ' starts without mods until they are moved back.
+                    ' starts without mods until they are moved back. Into an existing folder it would
+                    ' merge the two and throw on files of the same name, so the earlier backup that
+                    ' this one replaces goes first.
+                    If My.Computer.FileSystem.DirectoryExists("C:\TheSims3.Backup\Mods_WA") Then My.Computer.FileSystem.DeleteDirectory("C:\TheSims3.Backup\Mods_WA", FileIO.DeleteDirectoryOption.DeleteAllContents)
                     My.Computer.FileSystem.MoveDirectory(wa + "\Mods", "C:\TheSims3.Backup\Mods_WA")
                 Catch
                     lb.Items.Add("ERROR: Could not move WA Mods directory")
                 End Try
-                If My.Computer.FileSystem.DirectoryExists(s3 + "\Mods") = CInt(True) Then
-                    Try
-                        My.Computer.FileSystem.MoveDirectory(s3 + "\Mods", "C:\TheSims3.Backup\Mods_S3")
-                    Catch
-                        lb.Items.Add("ERROR: Could not move S3 Mods directory")
-                    End Try
-                    If My.Computer.FileSystem.DirectoryExists(hels + "\Mods") = CInt(True) Then
-                        Try
-                            My.Computer.FileSystem.MoveDirectory(hels + "\Mods", "C:\TheSims3.Backup\Mods_HELS")
-                        Catch
-                            lb.Items.Add("ERROR: Could not move HELS Mods directory")
-                        End Try
-                    Else
-                        lb.Items.Add("FAILED! An error prevented this task being completed")
-                    End If
-                End If
+            End If
+            If My.Computer.FileSystem.DirectoryExists(s3 + "\Mods") = CInt(True) Then
+                Try
+                    If My.Computer.FileSystem.DirectoryExists("C:\TheSims3.Backup\Mods_S3") Then My.Computer.FileSystem.DeleteDirectory("C:\TheSims3.Backup\Mods_S3", FileIO.DeleteDirectoryOption.DeleteAllContents)
+                    My.Computer.FileSystem.MoveDirectory(s3 + "\Mods", "C:\TheSims3.Backup\Mods_S3")
+                Catch
+                    lb.Items.Add("ERROR: Could not move S3 Mods directory")
+                End Try
+            End If
+            If My.Computer.FileSystem.DirectoryExists(hels + "\Mods") = CInt(True) Then
+                Try
+                    If My.Computer.FileSystem.DirectoryExists("C:\TheSims3.Backup\Mods_HELS") Then My.Computer.FileSystem.DeleteDirectory("C:\TheSims3.Backup\Mods_HELS", FileIO.DeleteDirectoryOption.DeleteAllContents)
+                    My.Computer.FileSystem.MoveDirectory(hels + "\Mods", "C:\TheSims3.Backup\Mods_HELS")
+                Catch
+                    lb.Items.Add("ERROR: Could not move HELS Mods directory")
+                End Try
             End If
         End If
 
         If btn64.Checked = True Then
             If My.Computer.FileSystem.DirectoryExists(wa64 + "\Mods") = CInt(True) Then
                 Try
+                    If My.Computer.FileSystem.DirectoryExists("C:\TheSims3.Backup\Mods_WA") Then My.Computer.FileSystem.DeleteDirectory("C:\TheSims3.Backup\Mods_WA", FileIO.DeleteDirectoryOption.DeleteAllContents)
                     My.Computer.FileSystem.MoveDirectory(wa64 + "\Mods", "C:\TheSims3.Backup\Mods_WA")
                 Catch
                     lb.Items.Add("ERROR: Could not move WA64 Mods directory")
                 End Try
-                If My.Computer.FileSystem.DirectoryExists(s364 + "\Mods") = CInt(True) Then
-                    Try
-                        My.Computer.FileSystem.MoveDirectory(s364 + "\Mods", "C:\TheSims3.Backup\Mods_S3")
-                    Catch
-                        lb.Items.Add("ERROR: Could not move S364 Mods directory")
-                    End Try
-                    If My.Computer.FileSystem.DirectoryExists(hels64 + "\Mods") = CInt(True) Then
-                        Try
-                            My.Computer.FileSystem.MoveDirectory(hels64 + "\Mods", "C:\TheSims3.Backup\Mods_HELS")
-                        Catch
-                            lb.Items.Add("ERROR: Could not move HELS64 Mods directory")
-                        End Try
-                    Else
-                        lb.Items.Add("FAILED! An error prevented this task being completed")
-                    End If
-                End If
+            End If
+            If My.Computer.FileSystem.DirectoryExists(s364 + "\Mods") = CInt(True) Then
+                Try
+                    If My.Computer.FileSystem.DirectoryExists("C:\TheSims3.Backup\Mods_S3") Then My.Computer.FileSystem.DeleteDirectory("C:\TheSims3.Backup\Mods_S3", FileIO.DeleteDirectoryOption.DeleteAllContents)
+                    My.Computer.FileSystem.MoveDirectory(s364 + "\Mods", "C:\TheSims3.Backup\Mods_S3")
+                Catch
+                    lb.Items.Add("ERROR: Could not move S364 Mods directory")
+                End Try
+            End If
+            If My.Computer.FileSystem.DirectoryExists(hels64 + "\Mods") = CInt(True) Then
+                Try
+                    If My.Computer.FileSystem.DirectoryExists("C:\TheSims3.Backup\Mods_HELS") Then My.Computer.FileSystem.DeleteDirectory("C:\TheSims3.Backup\Mods_HELS", FileIO.DeleteDirectoryOption.DeleteAllContents)
+                    My.Computer.FileSystem.MoveDirectory(hels64 + "\Mods", "C:\TheSims3.Backup\Mods_HELS")
+                Catch
+                    lb.Items.Add("ERROR: Could not move HELS64 Mods directory")
+                End Try
             End If
         End If
 
@@ -1011,13 +1000,16 @@ Public Class Form1
         lb.Items.Add("Refresh Userdata Initilized")
         lb.Items.Add("Rename previous UserData to 'The Sims 3 (OLD)'...")
 
-        ' Renaming keeps the old saves aside so the game can build a fresh folder. A folder named
-        ' "The Sims 3 (OLD)" must not already exist, since RenameDirectory throws when the new
-        ' name is taken.
+        ' Renaming keeps the old saves aside so the game can build a fresh folder. RenameDirectory
+        ' throws when a folder named "The Sims 3 (OLD)" already exists, and both are then kept.
         If My.Computer.FileSystem.DirectoryExists(My.Computer.FileSystem.SpecialDirectories.MyDocuments + "\Electronic Arts\The Sims 3") = CInt(True) Then
-            My.Computer.FileSystem.RenameDirectory(My.Computer.FileSystem.SpecialDirectories.MyDocuments + "\Electronic Arts\The Sims 3", "The Sims 3 (OLD)")
-            lb.Items.Add("Success!")
-            lb.Items.Add("The game will now launch to regenerate new save files")
+            Try
+                My.Computer.FileSystem.RenameDirectory(My.Computer.FileSystem.SpecialDirectories.MyDocuments + "\Electronic Arts\The Sims 3", "The Sims 3 (OLD)")
+                lb.Items.Add("Success!")
+                lb.Items.Add("The game will now launch to regenerate new save files")
+            Catch
+                lb.Items.Add("ERROR: Could not rename UserData to 'The Sims 3 (OLD)'")
+            End Try
 
         Else
             lb.Items.Add("Failed")

@@ -66,9 +66,11 @@ Module restore
 							Form1.lb.Items.Add("ERROR: Could not rename S3 Mods to ModsArchive")
 						End Try
 					End If
-					' This copy has no Try, so any exception ends restore_mods here. The later
-					' games and the cursor reset are skipped.
-					My.Computer.FileSystem.CopyDirectory("C:\TheSims3.Backup\Mods_S3", s3 & "\Mods")
+					Try
+						My.Computer.FileSystem.CopyDirectory("C:\TheSims3.Backup\Mods_S3", s3 & "\Mods")
+					Catch ex As Exception
+						Form1.lb.Items.Add("ERROR: Could not backup S3 Mods")
+					End Try
 				Else
 					Form1.lb.Items.Add("FAILED! An error prevented this task being completed")
 				End If
@@ -105,7 +107,7 @@ Module restore
 		End If
 
 		'World Adventures-------------------------------------------
-		If My.Computer.FileSystem.DirectoryExists(wa) = True AndAlso My.Computer.FileSystem.DirectoryExists("C:\TheSims3.Backup\Mods_WA") Then
+		If (My.Computer.FileSystem.DirectoryExists(wa) = True OrElse My.Computer.FileSystem.DirectoryExists(wa64)) AndAlso My.Computer.FileSystem.DirectoryExists("C:\TheSims3.Backup\Mods_WA") Then
 			Form1.lb.Items.Add("Restoring Sims 3 World Adventures Mods")
 			If Form1.btn32.Checked = True Then
 				'Backup WA Mods-------------------------------------------------------
@@ -151,8 +153,11 @@ Module restore
 							Form1.lb.Items.Add("ERROR: Could not rename WA64 Mods to ModsArchive")
 						End Try
 					End If
-					' No Try here, so an exception leaves the sub as on the 32-bit base-game copy.
-					My.Computer.FileSystem.CopyDirectory("C:\TheSims3.Backup\Mods_WA", wa64 & "\Mods")
+					Try
+						My.Computer.FileSystem.CopyDirectory("C:\TheSims3.Backup\Mods_WA", wa64 & "\Mods")
+					Catch ex As Exception
+						Form1.lb.Items.Add("ERROR: Could not backup WA Mods")
+					End Try
 				Else
 					Form1.lb.Items.Add("FAILED! An error prevented this task being completed")
 				End If
@@ -160,7 +165,7 @@ Module restore
 		End If
 
 		'High-End Loft Stuff----------------------------------------
-		If My.Computer.FileSystem.DirectoryExists(hels) = True AndAlso My.Computer.FileSystem.DirectoryExists("C:\TheSims3.Backup\Mods_HELS") Then
+		If (My.Computer.FileSystem.DirectoryExists(hels) = True OrElse My.Computer.FileSystem.DirectoryExists(hels64)) AndAlso My.Computer.FileSystem.DirectoryExists("C:\TheSims3.Backup\Mods_HELS") Then
 			Form1.lb.Items.Add("Restoring Sims 3 High-End Loft Stuff Mods")
 			If Form1.btn32.Checked = True Then
 				If My.Computer.FileSystem.DirectoryExists(hels & "\ModsArchive") Then
@@ -205,8 +210,11 @@ Module restore
 							Form1.lb.Items.Add("ERROR: Could not rename HELS64 Mods to ModsArchive")
 						End Try
 					End If
-					' No Try here, so an exception leaves the sub as on the 32-bit base-game copy.
-					My.Computer.FileSystem.CopyDirectory("C:\TheSims3.Backup\Mods_HELS", hels64 & "\Mods")
+					Try
+						My.Computer.FileSystem.CopyDirectory("C:\TheSims3.Backup\Mods_HELS", hels64 & "\Mods")
+					Catch ex As Exception
+						Form1.lb.Items.Add("ERROR: Could not backup HELS Mods")
+					End Try
 				Else
 					Form1.lb.Items.Add("FAILED! An error prevented this task being completed")
 				End If
@@ -241,21 +249,20 @@ Module restore
 					' The folder is cleared first so the copy lands in an empty target. A copy
 					' without overwrite throws on files that already exist.
 					My.Computer.FileSystem.DeleteDirectory(My.Computer.FileSystem.SpecialDirectories.MyDocuments & "\Electronic Arts\The Sims 3", FileIO.DeleteDirectoryOption.DeleteAllContents)
+					Form1.lb.Items.Add("Deleted previous userdata folder")
 				Catch ex As Exception
 					Form1.lb.Items.Add("FAILED: Could not delete previous userdata")
 				End Try
-
-				Form1.lb.Items.Add("Deleted previous userdata folder")
 			End If
 
 			'Restore userdata folder
 			Try
 				' If the delete above failed, existing files make this copy throw and log FAILED.
 				My.Computer.FileSystem.CopyDirectory("C:\TheSims3.Backup\UserData", My.Computer.FileSystem.SpecialDirectories.MyDocuments & "\Electronic Arts\The Sims 3")
+				Form1.lb.Items.Add("Success! The restore completed successfully!")
 			Catch ex As Exception
 				Form1.lb.Items.Add("FAILED: Could not restore userdata")
 			End Try
-			Form1.lb.Items.Add("Success! The restore completed successfully!")
 		Else
 			Form1.lb.Items.Add("No userdata backup could be found, restoring has failed!")
 		End If

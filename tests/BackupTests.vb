@@ -89,6 +89,46 @@ Public Class BackupTests
         Next
     End Sub
 
+    ''' <summary>Makes the restore's copy into the install's Mods fail: ModsArchive is a file, so Mods can't be renamed to it.</summary>
+    Private Sub Obstruct(product As String)
+        Touch(Path.Combine(Install(product), "ModsArchive"))
+    End Sub
+
+    <Fact>
+    Public Sub RestoreModsGoesOnWhenACopyFails()
+        If Not Isolated() Then Return
+        FillMods("backed up")
+        Open()
+        Main.ModsToolStripMenuItem.PerformClick()
+        FillMods("current")
+        Obstruct(Products(0))
+        Main.ModsToolStripMenuItem1.PerformClick()
+        Assert.Contains("ERROR: Could not backup S3 Mods", Lines)
+        Assert.Equal({"current"}, IO.File.ReadAllLines(Path.Combine(ModsOf(Products(0)), Products(0) & ".package")))
+        For Each product In Products.Skip(1)
+            Assert.Equal({"backed up"}, IO.File.ReadAllLines(Path.Combine(ModsOf(product), product & ".package")))
+        Next
+        Assert.Equal("You can find it in Program Files\Electronic Arts if you need it", Lines.Last())
+        Assert.Equal(Cursors.Default, Main.Cursor)
+    End Sub
+
+    <Fact>
+    Public Sub RestoreModsOn64BitRestoresEachGameAndGoesOnWhenACopyFails()
+        If Not Isolated() Then Return
+        FillMods("backed up")
+        OpenAs64Bit()
+        Main.ModsToolStripMenuItem.PerformClick()
+        FillMods("current")
+        Obstruct(Products(1))
+        Obstruct(Products(2))
+        Main.ModsToolStripMenuItem1.PerformClick()
+        Assert.Equal({"Restoring Sims 3 Mods", "Restoring Sims 3 World Adventures Mods", "ERROR: Could not backup WA Mods",
+                      "Restoring Sims 3 High-End Loft Stuff Mods", "ERROR: Could not backup HELS Mods", "The task has completed"},
+                     Lines.Where(Function(line) Not line.StartsWith("ERROR: Could not rename")).Take(6))
+        Assert.Equal({"backed up"}, IO.File.ReadAllLines(Path.Combine(ModsOf(Products(0)), Products(0) & ".package")))
+        Assert.Equal(Cursors.Default, Main.Cursor)
+    End Sub
+
     <Fact>
     Public Sub RestoreModsWithoutABackupTouchesNoInstall()
         If Not Isolated() Then Return

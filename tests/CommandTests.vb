@@ -47,6 +47,17 @@ Public Class CommandTests
     End Sub
 
     <Fact>
+    Public Sub FullDiagnosisOn64BitShowsTheGameVersions()
+        If Not Isolated() Then Return
+        Touch(Path.Combine(Install(Products(1)), "Caches", "TCC_Version.txt"), "tcc = 1")
+        Touch(Path.Combine(Install(Products(1)), "Game", "Bin", "skuversion.txt"), "gameversion = 2.0.86")
+        Touch(Path.Combine(Install(Products(2)), "Game", "Bin", "skuversion.txt"), "gameversion = 3.0.1")
+        OpenAs64Bit()
+        Main.GenerateLogToolStripMenuItem.PerformClick()
+        Assert.Equal({"tcc = 1", "gameversion = 2.0.86", "gameversion = 3.0.1", "   "}, Section("GAME VERSION"))
+    End Sub
+
+    <Fact>
     Public Sub FullDiagnosisOfACleanInstall()
         If Not Isolated() Then Return
         Open()

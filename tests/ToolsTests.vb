@@ -10,15 +10,6 @@ Public Class ToolsTests
                 Touch(Path.Combine(Documents, "Thumbnails", "CASThumbnails.package")), Touch(Path.Combine(Documents, "Thumbnails", "ObjectThumbnails.package"))}
     End Function
 
-    ''' <summary>Points the Wow6432Node values at the stand-in installs and opens the window with btn64 checked, as on 64-bit Windows.</summary>
-    Private Sub OpenAs64Bit()
-        For Each product In Products
-            Microsoft.Win32.Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Wow6432Node\Sims\" & product, "Install Dir", Install(product))
-        Next
-        Open()
-        Main.btn64.Checked = True
-    End Sub
-
     Private Shared Sub AssertGone(paths As IEnumerable(Of String))
         Assert.All(paths, Sub(gone) Assert.False(IO.File.Exists(gone) OrElse Directory.Exists(gone), gone))
     End Sub
@@ -57,7 +48,7 @@ Public Class ToolsTests
     End Sub
 
     <Fact>
-    Public Sub CleanPatchGameOverAnEarlierBackupReplacesIt()
+    Public Sub CleanPatchGameReplacesAnEarlierBackupAndKeepsTheOneNothingReplaces()
         If Not Isolated() Then Return
         Caches()
         Dim package = Touch(Path.Combine(ModsOf(Products(0)), "a.package"), "first")
@@ -65,22 +56,39 @@ Public Class ToolsTests
         Main.ModsToolStripMenuItem.PerformClick()
         Touch(package, "second")
         Answering(AddressOf Main.CleanPatchGameToolStripMenuItem.PerformClick)
-        Assert.Contains("Directory: C:\TheSims3.backup exists... deleting", Lines)
         Assert.DoesNotContain(Lines, Function(line) line.StartsWith("ERROR"))
         Assert.Equal({"second"}, IO.File.ReadAllLines(Path.Combine(Backup("Mods_S3"), "a.package")))
         Assert.All(Products, Sub(product) Assert.False(Directory.Exists(ModsOf(product))))
+        ' Run again before the mods are restored: the backup is then their only copy.
+        Answering(AddressOf Main.CleanPatchGameToolStripMenuItem.PerformClick)
+        Assert.Equal({"second"}, IO.File.ReadAllLines(Path.Combine(Backup("Mods_S3"), "a.package")))
     End Sub
 
     <Fact>
-    Public Sub CleanPatchGameOn64BitMovesTheHighEndLoftStuffModsToModsHels()
+    Public Sub CleanPatchGameMovesTheBaseGameModsWithoutWorldAdventuresMods()
         If Not Isolated() Then Return
+        Directory.Delete(ModsOf(Products(1)))
+        Dim package = Touch(Path.Combine(ModsOf(Products(0)), "a.package"))
+        Caches()
+        Open()
+        Answering(AddressOf Main.CleanPatchGameToolStripMenuItem.PerformClick)
+        Assert.True(IO.File.Exists(Path.Combine(Backup("Mods_S3"), "a.package")))
+        Assert.False(IO.File.Exists(package))
+    End Sub
+
+    <Fact>
+    Public Sub CleanPatchGameOn64BitMovesEachModsFolderToItsOwnBackup()
+        If Not Isolated() Then Return
+        Directory.Delete(ModsOf(Products(1)))
+        Dim base = Touch(Path.Combine(ModsOf(Products(0)), "base.package"))
         Dim hels = Touch(Path.Combine(ModsOf(Products(2)), "hels.package"))
         Caches()
         OpenAs64Bit()
         Answering(AddressOf Main.CleanPatchGameToolStripMenuItem.PerformClick)
-        Assert.DoesNotContain("ERROR: Could not move HELS64 Mods directory", Lines)
+        Assert.DoesNotContain(Lines, Function(line) line.StartsWith("ERROR"))
+        Assert.True(IO.File.Exists(Path.Combine(Backup("Mods_S3"), "base.package")))
         Assert.True(IO.File.Exists(Path.Combine(Backup("Mods_HELS"), "hels.package")))
-        Assert.False(IO.File.Exists(hels))
+        Assert.False(IO.File.Exists(base) OrElse IO.File.Exists(hels))
     End Sub
 
     Private Sub DeleteAwesomewareRemovesWhatItLists(sixtyFourBit As Boolean)
@@ -115,6 +123,17 @@ Public Class ToolsTests
         Assert.False(Directory.Exists(Documents))
         Assert.True(IO.File.Exists(Path.Combine(Documents & " (OLD)", "Saves", "a.sims3")))
         Assert.Equal({Program(Products(2), "S3Launcher.exe")}, Started(1))
+    End Sub
+
+    <Fact>
+    Public Sub CreateNewUserdataOverAnEarlierOneKeepsBoth()
+        If Not Isolated() Then Return
+        Dim current = Touch(Path.Combine(Documents, "Saves", "b.sims3"))
+        Dim earlier = Touch(Path.Combine(Documents & " (OLD)", "Saves", "a.sims3"))
+        Open()
+        Main.CreateNewUserdataToolStripMenuItem.PerformClick()
+        Assert.Equal("ERROR: Could not rename UserData to 'The Sims 3 (OLD)'", Lines(2))
+        Assert.True(IO.File.Exists(current) AndAlso IO.File.Exists(earlier))
     End Sub
 
     <Fact>

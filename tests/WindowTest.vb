@@ -92,6 +92,16 @@ Public MustInherit Class WindowTest
         Return Answering(AddressOf Main.Show)
     End Function
 
+    ''' <summary>Moves the stand-in installs' values under Wow6432Node and opens the window with btn64 checked, as on 64-bit Windows.</summary>
+    Protected Sub OpenAs64Bit()
+        For Each product In Products
+            Microsoft.Win32.Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Wow6432Node\Sims\" & product, "Install Dir", Install(product))
+            Microsoft.Win32.Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\Sims\" & product)
+        Next
+        Open()
+        Main.btn64.Checked = True
+    End Sub
+
     ''' <summary>Runs the action, closes each message box it opens and returns their texts.</summary>
     Protected Function Answering(action As Action) As List(Of String)
         Dim texts As New List(Of String)
