@@ -64,31 +64,30 @@ Public Class ToolsTests
         Assert.Equal({"second"}, IO.File.ReadAllLines(Path.Combine(Backup("Mods_S3"), "a.package")))
     End Sub
 
-    <Fact>
-    Public Sub CleanPatchGameMovesTheBaseGameModsWithoutWorldAdventuresMods()
-        If Not Isolated() Then Return
-        Directory.Delete(ModsOf(Products(1)))
-        Dim package = Touch(Path.Combine(ModsOf(Products(0)), "a.package"))
-        Caches()
-        Open()
-        Answering(AddressOf Main.CleanPatchGameToolStripMenuItem.PerformClick)
-        Assert.True(IO.File.Exists(Path.Combine(Backup("Mods_S3"), "a.package")))
-        Assert.False(IO.File.Exists(package))
-    End Sub
-
-    <Fact>
-    Public Sub CleanPatchGameOn64BitMovesEachModsFolderToItsOwnBackup()
-        If Not Isolated() Then Return
+    ''' <summary>World Adventures has no Mods folder; the base game's and High-End Loft Stuff's still go to their own backups.</summary>
+    Private Sub CleanPatchGameMovesEachModsFolderToItsOwnBackup(sixtyFourBit As Boolean)
         Directory.Delete(ModsOf(Products(1)))
         Dim base = Touch(Path.Combine(ModsOf(Products(0)), "base.package"))
         Dim hels = Touch(Path.Combine(ModsOf(Products(2)), "hels.package"))
         Caches()
-        OpenAs64Bit()
+        If sixtyFourBit Then OpenAs64Bit() Else Open()
         Answering(AddressOf Main.CleanPatchGameToolStripMenuItem.PerformClick)
         Assert.DoesNotContain(Lines, Function(line) line.StartsWith("ERROR"))
         Assert.True(IO.File.Exists(Path.Combine(Backup("Mods_S3"), "base.package")))
         Assert.True(IO.File.Exists(Path.Combine(Backup("Mods_HELS"), "hels.package")))
         Assert.False(IO.File.Exists(base) OrElse IO.File.Exists(hels))
+    End Sub
+
+    <Fact>
+    Public Sub CleanPatchGameMovesEachModsFolderToItsOwnBackup()
+        If Not Isolated() Then Return
+        CleanPatchGameMovesEachModsFolderToItsOwnBackup(False)
+    End Sub
+
+    <Fact>
+    Public Sub CleanPatchGameOn64BitMovesEachModsFolderToItsOwnBackup()
+        If Not Isolated() Then Return
+        CleanPatchGameMovesEachModsFolderToItsOwnBackup(True)
     End Sub
 
     Private Sub DeleteAwesomewareRemovesWhatItLists(sixtyFourBit As Boolean)
