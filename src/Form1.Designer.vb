@@ -32,7 +32,7 @@ Partial Class Form1
         Me.ExitToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.ToolsToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.CleanPatchGameToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
-        Me.CleToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.ClearCachesToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.DeleteAwesomewareToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.CreateNewUserdataToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.LaunchGameToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
@@ -117,7 +117,7 @@ Partial Class Form1
         '
         'ToolsToolStripMenuItem
         '
-        Me.ToolsToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.CleanPatchGameToolStripMenuItem, Me.CleToolStripMenuItem, Me.DeleteAwesomewareToolStripMenuItem, Me.CreateNewUserdataToolStripMenuItem, Me.LaunchGameToolStripMenuItem})
+        Me.ToolsToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.CleanPatchGameToolStripMenuItem, Me.ClearCachesToolStripMenuItem, Me.DeleteAwesomewareToolStripMenuItem, Me.CreateNewUserdataToolStripMenuItem, Me.LaunchGameToolStripMenuItem})
         Me.ToolsToolStripMenuItem.Name = "ToolsToolStripMenuItem"
         Me.ToolsToolStripMenuItem.Size = New System.Drawing.Size(48, 20)
         Me.ToolsToolStripMenuItem.Text = "Tools"
@@ -128,11 +128,11 @@ Partial Class Form1
         Me.CleanPatchGameToolStripMenuItem.Size = New System.Drawing.Size(187, 22)
         Me.CleanPatchGameToolStripMenuItem.Text = "Clean Patch Game"
         '
-        'CleToolStripMenuItem
+        'ClearCachesToolStripMenuItem
         '
-        Me.CleToolStripMenuItem.Name = "CleToolStripMenuItem"
-        Me.CleToolStripMenuItem.Size = New System.Drawing.Size(187, 22)
-        Me.CleToolStripMenuItem.Text = "Clear Caches"
+        Me.ClearCachesToolStripMenuItem.Name = "ClearCachesToolStripMenuItem"
+        Me.ClearCachesToolStripMenuItem.Size = New System.Drawing.Size(187, 22)
+        Me.ClearCachesToolStripMenuItem.Text = "Clear Caches"
         '
         'DeleteAwesomewareToolStripMenuItem
         '
@@ -385,7 +385,7 @@ Partial Class Form1
     Friend WithEvents ExitToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents CleanPatchGameToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents CleToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ClearCachesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents DeleteAwesomewareToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents CreateNewUserdataToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ScanToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem

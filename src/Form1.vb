@@ -96,7 +96,7 @@ Public Class Form1
     ''' Deletes the game's cache packages under My Documents. It is also run from Clean Patch and
     ''' Safe Mode through PerformClick.
     ''' </summary>
-    Private Sub CleaToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CleToolStripMenuItem.Click
+    Private Sub ClearCachesToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ClearCachesToolStripMenuItem.Click
         UiHelper.log()
         ' When patcher is checked, the caller (Clean Patch or Safe Mode) has already written
         ' progress lines. The list is kept and the cache output goes below them.
@@ -773,7 +773,7 @@ Public Class Form1
         lb.Items.Add("Initializing clean patch process...")
         Me.Cursor = Cursors.WaitCursor
         ' Runs the cache cleaner synchronously, before any mods are moved.
-        CleToolStripMenuItem.PerformClick()
+        ClearCachesToolStripMenuItem.PerformClick()
 
 
         'Building delete mods tree
@@ -1429,7 +1429,7 @@ Public Class Form1
         ' below this line.
         lb.Items.Add("Attempting to run TS3 in 'Safe Mode'")
         patcher.Checked = 1
-        CleToolStripMenuItem.PerformClick()
+        ClearCachesToolStripMenuItem.PerformClick()
         lb.Items.Add("Disabling all mods...")
 
 

@@ -19,7 +19,7 @@ Public Class ToolsTests
         If Not Isolated() Then Return
         Dim files = Caches()
         Open()
-        Main.CleToolStripMenuItem.PerformClick()
+        Main.ClearCachesToolStripMenuItem.PerformClick()
         Assert.Equal({"Initialize cache cleaner", "The following files have been deleted:"}.Concat(files).Concat({"...", "The operation completed successfully!"}), Lines)
         AssertGone(files)
     End Sub
@@ -43,7 +43,7 @@ Public Class ToolsTests
         Assert.All(Products, Sub(product) Assert.False(Directory.Exists(ModsOf(product))))
         Assert.True(IO.File.Exists(Path.Combine(Backup("UserData"), "Saves", "a.sims3")))
         Assert.Equal({Program(Products(2), "S3Launcher.exe")}, Started(1))
-        Main.CleToolStripMenuItem.PerformClick()
+        Main.ClearCachesToolStripMenuItem.PerformClick()
         Assert.Equal("Initialize cache cleaner", Lines(0))
     End Sub
 
