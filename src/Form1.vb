@@ -23,11 +23,11 @@ Public Class Form1
         On Error Resume Next
         ' Once executed, On Error Resume Next stays in force for the rest of this handler. Any
         ' later failure here, including a registry read, is skipped and the next statement runs.
-        Dim tsR3Running() As Process = System.Diagnostics.Process.GetProcessesByName("TS3")
+        Dim ts3Running() As Process = System.Diagnostics.Process.GetProcessesByName("TS3")
         On Error Resume Next
         ' GetProcessesByName takes the name without ".exe". It returns an empty array, not
         ' Nothing, when no such process runs, so a Count() of 0 means the game is not running.
-        If tsR3Running.Count() <> 0 Then
+        If ts3Running.Count() <> 0 Then
             MsgBox("The Sims 3 is currently running, please close it and try again", MsgBoxStyle.Exclamation)
             ' Close does not leave this handler. The registry reads below still run before the
             ' form goes away.
@@ -36,9 +36,9 @@ Public Class Form1
 
         'check for the game runnin
         On Error Resume Next
-        Dim tsR3wORunning() As Process = System.Diagnostics.Process.GetProcessesByName("TS3EP01")
+        Dim ts3WaRunning() As Process = System.Diagnostics.Process.GetProcessesByName("TS3EP01")
         On Error Resume Next
-        If tsR3wORunning.Count() <> 0 Then
+        If ts3WaRunning.Count() <> 0 Then
             MsgBox("The Sims 3 World Adventures is currently running, please close it and try again", MsgBoxStyle.Exclamation)
             Me.Close()
         End If
@@ -679,7 +679,7 @@ Public Class Form1
         Dim Alcohol120() As Process = System.Diagnostics.Process.GetProcessesByName("Alcohol")
         Dim CloneCDP() As Process = System.Diagnostics.Process.GetProcessesByName("clonecd")
         Dim CloneCDTrayP() As Process = System.Diagnostics.Process.GetProcessesByName("clonecdtray")
-        Dim PehantomCDP() As Process = System.Diagnostics.Process.GetProcessesByName("pcdservice")
+        Dim PhantomCDP() As Process = System.Diagnostics.Process.GetProcessesByName("pcdservice")
         Dim NeroImageP() As Process = System.Diagnostics.Process.GetProcessesByName("ImageDrive")
         Dim VeritasP() As Process = System.Diagnostics.Process.GetProcessesByName("tfswctrl")
 
@@ -701,7 +701,7 @@ Public Class Form1
                             lb.Items.Add("CloneCD: This program has known incompatibities with TS3")
                         Else : If CloneCDTrayP.Count <> 0 Then
                                 lb.Items.Add("CloneCD Tray: This program has known incompatibities with TS3")
-                            Else : If PehantomCDP.Count <> 0 Then
+                            Else : If PhantomCDP.Count <> 0 Then
                                     lb.Items.Add("Phantom CD: This program has known incompatibities with TS3")
                                 Else : If NeroImageP.Count <> 0 Then
                                         lb.Items.Add("Nero Image Drive: This program has known incompatibities with TS3")
