@@ -76,10 +76,9 @@ Public Class Form1
             ' btn32, btn64, conflict and patcher sit at x 501 to 520, past the 437-pixel client
             ' width. They are never seen and serve only as state flags that the menu handlers
             ' read. They are radio buttons in one container, so checking one clears the other.
-            ' Assigning 1 converts to True.
-            btn64.Checked = 1
+            btn64.Checked = True
         Else
-            btn32.Checked = 1
+            btn32.Checked = True
         End If
 
         ' This line is reached even when reads above failed, because Resume Next hides those
@@ -196,9 +195,7 @@ Public Class Form1
         'BEGIN CRITICAL ERRORS SCAN
         lb.Items.Add("====BEGIN CRITCIAL ERRORS====")
 
-        ' FileExists returns a Boolean, and in VB True converts to -1. The "= CInt(True)" and "=
-        ' -1" tests used in this file both mean the file exists.
-        If My.Computer.FileSystem.FileExists(My.Computer.FileSystem.SpecialDirectories.MyDocuments + "\Electronic Arts\The Sims 3\DiscFailure.log") = CInt(True) Then
+        If My.Computer.FileSystem.FileExists(My.Computer.FileSystem.SpecialDirectories.MyDocuments + "\Electronic Arts\The Sims 3\DiscFailure.log") = True Then
             lb.Items.Add("DiskFailure log detected! Contents displayed below")
             sr = New System.IO.StreamReader(My.Computer.FileSystem.SpecialDirectories.MyDocuments + "\Electronic Arts\The Sims 3\DiscFailure.log")
             ' Peek returns -1 at end of stream, so every line, blank ones included, is read until
@@ -214,7 +211,7 @@ Public Class Form1
         'END CRITICAL ERROR SCAN
         'BEGIN CONFLICTING PROGS SCAN
 
-        conflict.Checked = 1 'hides extra results
+        conflict.Checked = True 'hides extra results
         lb.Items.Add("   ")
         lb.Items.Add("====BEGIN CONFLICTING SOFTWARE====")
         ' conflict is checked just above, so the conflict handler keeps this list, skips its own
@@ -224,7 +221,7 @@ Public Class Form1
 
         ' This must be unchecked again, or a later direct conflict scan would not clear the list
         ' or set the cursor.
-        conflict.Checked = 0 'returns to normal options
+        conflict.Checked = False 'returns to normal options
         'END Conflicting progs scan
         'BEGIN broken packages scan
 
@@ -321,11 +318,11 @@ Public Class Form1
         ' Version.tag is renamed to Version.txt and read, then renamed back at the step below.
         ' Resume Next is in force by now, so that step runs even if the read failed, and the file
         ' ends up as Version.tag again.
-        If My.Computer.FileSystem.FileExists(My.Computer.FileSystem.SpecialDirectories.MyDocuments + "\Electronic Arts\The Sims 3\Version.tag") = -1 Then
+        If My.Computer.FileSystem.FileExists(My.Computer.FileSystem.SpecialDirectories.MyDocuments + "\Electronic Arts\The Sims 3\Version.tag") = True Then
             ' RenameFile takes only the new file name, not a path, so the file stays in the same
             ' folder.
             My.Computer.FileSystem.RenameFile(My.Computer.FileSystem.SpecialDirectories.MyDocuments + "\Electronic Arts\The Sims 3\Version.tag", "Version.txt")
-            If My.Computer.FileSystem.FileExists(My.Computer.FileSystem.SpecialDirectories.MyDocuments + "\Electronic Arts\The Sims 3\Version.txt") = -1 Then
+            If My.Computer.FileSystem.FileExists(My.Computer.FileSystem.SpecialDirectories.MyDocuments + "\Electronic Arts\The Sims 3\Version.txt") = True Then
                 sr = New System.IO.StreamReader(My.Computer.FileSystem.SpecialDirectories.MyDocuments + "\Electronic Arts\The Sims 3\Version.txt")
                 While sr.Peek > -1
                     lb.Items.Add(sr.ReadLine())
@@ -335,12 +332,12 @@ Public Class Form1
         End If
 
         ' Any Version.txt found here is renamed to Version.tag, even one this run did not create.
-        If My.Computer.FileSystem.FileExists(My.Computer.FileSystem.SpecialDirectories.MyDocuments + "\Electronic Arts\The Sims 3\Version.txt") = -1 Then My.Computer.FileSystem.RenameFile(My.Computer.FileSystem.SpecialDirectories.MyDocuments + "\Electronic Arts\The Sims 3\Version.txt", "Version.tag")
+        If My.Computer.FileSystem.FileExists(My.Computer.FileSystem.SpecialDirectories.MyDocuments + "\Electronic Arts\The Sims 3\Version.txt") = True Then My.Computer.FileSystem.RenameFile(My.Computer.FileSystem.SpecialDirectories.MyDocuments + "\Electronic Arts\The Sims 3\Version.txt", "Version.tag")
 
         If btn32.Checked = True Then
             ' TCC_Version.txt is read from the WA Caches folder and skuversion.txt from Game\Bin.
             ' Each is shown only when present.
-            If My.Computer.FileSystem.FileExists(wa + "\Caches\TCC_Version.txt") = -1 Then
+            If My.Computer.FileSystem.FileExists(wa + "\Caches\TCC_Version.txt") = True Then
                 sr = New System.IO.StreamReader(wa + "\Caches\TCC_Version.txt")
                 While sr.Peek > -1
                     lb.Items.Add(sr.ReadLine())
@@ -349,7 +346,7 @@ Public Class Form1
             End If
         End If
         If btn64.Checked = True Then
-            If My.Computer.FileSystem.FileExists(wa64 + "\Caches\TCC_Version.txt") = -1 Then
+            If My.Computer.FileSystem.FileExists(wa64 + "\Caches\TCC_Version.txt") = True Then
                 sr = New System.IO.StreamReader(wa64 + "\Caches\TCC_Version.txt")
                 While sr.Peek > -1
                     lb.Items.Add(sr.ReadLine())
@@ -359,7 +356,7 @@ Public Class Form1
         End If
 
         If btn32.Checked = True Then
-            If My.Computer.FileSystem.FileExists(wa + "\Game\Bin\skuversion.txt") = -1 Then
+            If My.Computer.FileSystem.FileExists(wa + "\Game\Bin\skuversion.txt") = True Then
                 sr = New System.IO.StreamReader(wa + "\Game\Bin\skuversion.txt")
                 While sr.Peek > -1
                     lb.Items.Add(sr.ReadLine())
@@ -368,7 +365,7 @@ Public Class Form1
             End If
         End If
         If btn64.Checked = True Then
-            If My.Computer.FileSystem.FileExists(wa64 + "\Game\Bin\skuversion.txt") = -1 Then
+            If My.Computer.FileSystem.FileExists(wa64 + "\Game\Bin\skuversion.txt") = True Then
                 sr = New System.IO.StreamReader(wa64 + "\Game\Bin\skuversion.txt")
                 While sr.Peek > -1
                     lb.Items.Add(sr.ReadLine())
@@ -378,7 +375,7 @@ Public Class Form1
         End If
 
         If btn32.Checked = True Then
-            If My.Computer.FileSystem.FileExists(hels + "\Game\Bin\skuversion.txt") = -1 Then
+            If My.Computer.FileSystem.FileExists(hels + "\Game\Bin\skuversion.txt") = True Then
                 sr = New System.IO.StreamReader(hels + "\Game\Bin\skuversion.txt")
                 While sr.Peek > -1
                     lb.Items.Add(sr.ReadLine())
@@ -387,7 +384,7 @@ Public Class Form1
             End If
         End If
         If btn64.Checked = True Then
-            If My.Computer.FileSystem.FileExists(hels64 + "\Game\Bin\skuversion.txt") = -1 Then
+            If My.Computer.FileSystem.FileExists(hels64 + "\Game\Bin\skuversion.txt") = True Then
                 sr = New System.IO.StreamReader(hels64 + "\Game\Bin\skuversion.txt")
                 While sr.Peek > -1
                     lb.Items.Add(sr.ReadLine())
@@ -402,7 +399,7 @@ Public Class Form1
 
         ' DeviceConfig.log and Options.ini are printed line by line when present. A missing file
         ' leaves its section empty, with no note.
-        If My.Computer.FileSystem.FileExists(My.Computer.FileSystem.SpecialDirectories.MyDocuments + "\Electronic Arts\The Sims 3\DeviceConfig.log") = CInt(True) Then
+        If My.Computer.FileSystem.FileExists(My.Computer.FileSystem.SpecialDirectories.MyDocuments + "\Electronic Arts\The Sims 3\DeviceConfig.log") = True Then
             sr = New System.IO.StreamReader(My.Computer.FileSystem.SpecialDirectories.MyDocuments + "\Electronic Arts\The Sims 3\DeviceConfig.log")
             While sr.Peek > -1
                 lb.Items.Add(sr.ReadLine())
@@ -413,7 +410,7 @@ Public Class Form1
         lb.Items.Add("   ")
         lb.Items.Add("====BEGIN GAME EXTERNAL OPTIONS====")
 
-        If My.Computer.FileSystem.FileExists(My.Computer.FileSystem.SpecialDirectories.MyDocuments + "\Electronic Arts\The Sims 3\Options.ini") = CInt(True) Then
+        If My.Computer.FileSystem.FileExists(My.Computer.FileSystem.SpecialDirectories.MyDocuments + "\Electronic Arts\The Sims 3\Options.ini") = True Then
             sr = New System.IO.StreamReader(My.Computer.FileSystem.SpecialDirectories.MyDocuments + "\Electronic Arts\The Sims 3\Options.ini")
             While sr.Peek > -1
                 lb.Items.Add(sr.ReadLine())
@@ -575,15 +572,15 @@ Public Class Form1
         lb.Items.Add("====BEGIN MOD FOLDER SETUP====")
         'determine mod folder existance
         If btn32.Checked = True Then
-            If My.Computer.FileSystem.DirectoryExists(s3 + "\Mods") = CInt(True) Then
+            If My.Computer.FileSystem.DirectoryExists(s3 + "\Mods") = True Then
                 lb.Items.Add("'The Sims 3\Mods' Folder Exists = True")
             Else : lb.Items.Add("'The Sims 3\Mods' Folder Exists = False")
             End If
-            If My.Computer.FileSystem.DirectoryExists(wa + "\Mods") = CInt(True) Then
+            If My.Computer.FileSystem.DirectoryExists(wa + "\Mods") = True Then
                 lb.Items.Add("'The Sims 3 World Adventures\Mods' Folder Exists = True")
             Else : lb.Items.Add("'The Sims 3 World Adventures\Mods' Folder Exists = False")
             End If
-            If My.Computer.FileSystem.DirectoryExists(hels + "\Mods") = CInt(True) Then
+            If My.Computer.FileSystem.DirectoryExists(hels + "\Mods") = True Then
                 lb.Items.Add("'The Sims 3 High-End Loft Stuff\Mods' Folder Exists = True")
             Else : lb.Items.Add("'The Sims 3 High-End Loft Stuff' Folder Exists = False")
             End If
@@ -591,15 +588,15 @@ Public Class Form1
         End If
         '64bit check mod folders
         If btn64.Checked = True Then
-            If My.Computer.FileSystem.DirectoryExists(s364 + "\Mods") = CInt(True) Then
+            If My.Computer.FileSystem.DirectoryExists(s364 + "\Mods") = True Then
                 lb.Items.Add("'The Sims 3\Mods' Folder Exists = True")
             Else : lb.Items.Add("'The Sims 3\Mods' Folder Exists = False")
             End If
-            If My.Computer.FileSystem.DirectoryExists(wa64 + "\Mods") = CInt(True) Then
+            If My.Computer.FileSystem.DirectoryExists(wa64 + "\Mods") = True Then
                 lb.Items.Add("'The Sims 3 World Adventures\Mods' Folder Exists = True")
             Else : lb.Items.Add("'The Sims 3 World Adventures\Mods' Folder Exists = False")
             End If
-            If My.Computer.FileSystem.DirectoryExists(hels64 + "\Mods") = CInt(True) Then
+            If My.Computer.FileSystem.DirectoryExists(hels64 + "\Mods") = True Then
                 lb.Items.Add("'The Sims 3 High-End Loft Stuff\Mods' Folder Exists = True")
             Else : lb.Items.Add("'The Sims 3 High-End Loft Stuff\Mods' Folder Exists = False")
             End If
@@ -638,7 +635,7 @@ Public Class Form1
 
 
         'new world cache files
-        If My.Computer.FileSystem.DirectoryExists(My.Computer.FileSystem.SpecialDirectories.MyDocuments + "\Electronic Arts\The Sims 3\WorldCaches") = -1 Then
+        If My.Computer.FileSystem.DirectoryExists(My.Computer.FileSystem.SpecialDirectories.MyDocuments + "\Electronic Arts\The Sims 3\WorldCaches") = True Then
             ' The WorldCaches listing and both thumbnail listings sit inside the WorldCaches test
             ' above. Thumbnails are reported only when WorldCaches exists.
             On Error Resume Next
@@ -768,7 +765,7 @@ Public Class Form1
         UiHelper.log()
         ' Checked so the cache cleaner below appends to this list instead of clearing it. It is
         ' reset at the end of this handler.
-        patcher.Checked = 1
+        patcher.Checked = True
         lb.Items.Clear()
         lb.Items.Add("Initializing clean patch process...")
         Me.Cursor = Cursors.WaitCursor
@@ -794,7 +791,7 @@ Public Class Form1
         lb.Items.Add("Moving mods...")
         If btn32.Checked = True Then
             ' Each Mods folder is moved on its own, whichever of the others exist.
-            If My.Computer.FileSystem.DirectoryExists(wa + "\Mods") = CInt(True) Then
+            If My.Computer.FileSystem.DirectoryExists(wa + "\Mods") = True Then
                 Try
                     ' MoveDirectory takes the whole Mods folder out of the install. The game then
                     ' starts without mods until they are moved back. Into an existing folder it would
@@ -806,7 +803,7 @@ Public Class Form1
                     lb.Items.Add("ERROR: Could not move WA Mods directory")
                 End Try
             End If
-            If My.Computer.FileSystem.DirectoryExists(s3 + "\Mods") = CInt(True) Then
+            If My.Computer.FileSystem.DirectoryExists(s3 + "\Mods") = True Then
                 Try
                     If My.Computer.FileSystem.DirectoryExists("C:\TheSims3.Backup\Mods_S3") Then My.Computer.FileSystem.DeleteDirectory("C:\TheSims3.Backup\Mods_S3", FileIO.DeleteDirectoryOption.DeleteAllContents)
                     My.Computer.FileSystem.MoveDirectory(s3 + "\Mods", "C:\TheSims3.Backup\Mods_S3")
@@ -814,7 +811,7 @@ Public Class Form1
                     lb.Items.Add("ERROR: Could not move S3 Mods directory")
                 End Try
             End If
-            If My.Computer.FileSystem.DirectoryExists(hels + "\Mods") = CInt(True) Then
+            If My.Computer.FileSystem.DirectoryExists(hels + "\Mods") = True Then
                 Try
                     If My.Computer.FileSystem.DirectoryExists("C:\TheSims3.Backup\Mods_HELS") Then My.Computer.FileSystem.DeleteDirectory("C:\TheSims3.Backup\Mods_HELS", FileIO.DeleteDirectoryOption.DeleteAllContents)
                     My.Computer.FileSystem.MoveDirectory(hels + "\Mods", "C:\TheSims3.Backup\Mods_HELS")
@@ -825,7 +822,7 @@ Public Class Form1
         End If
 
         If btn64.Checked = True Then
-            If My.Computer.FileSystem.DirectoryExists(wa64 + "\Mods") = CInt(True) Then
+            If My.Computer.FileSystem.DirectoryExists(wa64 + "\Mods") = True Then
                 Try
                     If My.Computer.FileSystem.DirectoryExists("C:\TheSims3.Backup\Mods_WA") Then My.Computer.FileSystem.DeleteDirectory("C:\TheSims3.Backup\Mods_WA", FileIO.DeleteDirectoryOption.DeleteAllContents)
                     My.Computer.FileSystem.MoveDirectory(wa64 + "\Mods", "C:\TheSims3.Backup\Mods_WA")
@@ -833,7 +830,7 @@ Public Class Form1
                     lb.Items.Add("ERROR: Could not move WA64 Mods directory")
                 End Try
             End If
-            If My.Computer.FileSystem.DirectoryExists(s364 + "\Mods") = CInt(True) Then
+            If My.Computer.FileSystem.DirectoryExists(s364 + "\Mods") = True Then
                 Try
                     If My.Computer.FileSystem.DirectoryExists("C:\TheSims3.Backup\Mods_S3") Then My.Computer.FileSystem.DeleteDirectory("C:\TheSims3.Backup\Mods_S3", FileIO.DeleteDirectoryOption.DeleteAllContents)
                     My.Computer.FileSystem.MoveDirectory(s364 + "\Mods", "C:\TheSims3.Backup\Mods_S3")
@@ -841,7 +838,7 @@ Public Class Form1
                     lb.Items.Add("ERROR: Could not move S364 Mods directory")
                 End Try
             End If
-            If My.Computer.FileSystem.DirectoryExists(hels64 + "\Mods") = CInt(True) Then
+            If My.Computer.FileSystem.DirectoryExists(hels64 + "\Mods") = True Then
                 Try
                     If My.Computer.FileSystem.DirectoryExists("C:\TheSims3.Backup\Mods_HELS") Then My.Computer.FileSystem.DeleteDirectory("C:\TheSims3.Backup\Mods_HELS", FileIO.DeleteDirectoryOption.DeleteAllContents)
                     My.Computer.FileSystem.MoveDirectory(hels64 + "\Mods", "C:\TheSims3.Backup\Mods_HELS")
@@ -864,22 +861,22 @@ Public Class Form1
         ' launcher found is used, in the order HELS, WA, base game.
         Try
             If btn32.Checked = True Then
-                If My.Computer.FileSystem.FileExists(hels + "\game\bin\S3Launcher.exe") = -1 Then
+                If My.Computer.FileSystem.FileExists(hels + "\game\bin\S3Launcher.exe") = True Then
                     Shell(hels + "\game\bin\S3Launcher.exe", vbMinimizedFocus)
-                ElseIf My.Computer.FileSystem.FileExists(wa + "\game\bin\S3Launcher.exe") = -1 Then
+                ElseIf My.Computer.FileSystem.FileExists(wa + "\game\bin\S3Launcher.exe") = True Then
                     Shell(wa + "\game\bin\S3Launcher.exe", vbMinimizedFocus)
-                ElseIf My.Computer.FileSystem.FileExists(s3 + "\game\bin\S3Launcher.exe") = -1 Then
+                ElseIf My.Computer.FileSystem.FileExists(s3 + "\game\bin\S3Launcher.exe") = True Then
                     Shell(s3 + "\game\bin\S3Launcher.exe", vbMinimizedFocus)
                 Else : lb.Items.Add("Could not locate launcher, please do so manually")
                 End If
             End If
 
             If btn64.Checked = True Then
-                If My.Computer.FileSystem.FileExists(hels64 + "\game\bin\S3Launcher.exe") = -1 Then
+                If My.Computer.FileSystem.FileExists(hels64 + "\game\bin\S3Launcher.exe") = True Then
                     Shell(hels64 + "\game\bin\S3Launcher.exe", vbMinimizedFocus)
-                ElseIf My.Computer.FileSystem.FileExists(wa64 + "\game\bin\S3Launcher.exe") = -1 Then
+                ElseIf My.Computer.FileSystem.FileExists(wa64 + "\game\bin\S3Launcher.exe") = True Then
                     Shell(wa64 + "\game\bin\S3Launcher.exe", vbMinimizedFocus)
-                ElseIf My.Computer.FileSystem.FileExists(s364 + "\game\bin\S3Launcher.exe") = -1 Then
+                ElseIf My.Computer.FileSystem.FileExists(s364 + "\game\bin\S3Launcher.exe") = True Then
                     Shell(s364 + "\game\bin\S3Launcher.exe", vbMinimizedFocus)
                 Else : lb.Items.Add("Could not locate launcher, please do so manually")
                 End If
@@ -891,7 +888,7 @@ Public Class Form1
         End Try
         lb.Items.Add("The process completed successfully!")
         ' Reset so that a later direct cache-clean click clears the list again.
-        patcher.Checked = 0
+        patcher.Checked = False
         MsgBox("The process completed successfully!")
     End Sub
 
@@ -1002,7 +999,7 @@ Public Class Form1
 
         ' Renaming keeps the old saves aside so the game can build a fresh folder. RenameDirectory
         ' throws when a folder named "The Sims 3 (OLD)" already exists, and both are then kept.
-        If My.Computer.FileSystem.DirectoryExists(My.Computer.FileSystem.SpecialDirectories.MyDocuments + "\Electronic Arts\The Sims 3") = CInt(True) Then
+        If My.Computer.FileSystem.DirectoryExists(My.Computer.FileSystem.SpecialDirectories.MyDocuments + "\Electronic Arts\The Sims 3") = True Then
             Try
                 My.Computer.FileSystem.RenameDirectory(My.Computer.FileSystem.SpecialDirectories.MyDocuments + "\Electronic Arts\The Sims 3", "The Sims 3 (OLD)")
                 lb.Items.Add("Success!")
@@ -1020,22 +1017,22 @@ Public Class Form1
 
         ' The launcher opens even when the rename failed.
         If btn32.Checked = True Then
-            If My.Computer.FileSystem.FileExists(hels + "\game\bin\S3Launcher.exe") = -1 Then
+            If My.Computer.FileSystem.FileExists(hels + "\game\bin\S3Launcher.exe") = True Then
                 Shell(hels + "\game\bin\S3Launcher.exe", vbMinimizedFocus)
-            ElseIf My.Computer.FileSystem.FileExists(wa + "\game\bin\S3Launcher.exe") = -1 Then
+            ElseIf My.Computer.FileSystem.FileExists(wa + "\game\bin\S3Launcher.exe") = True Then
                 Shell(wa + "\game\bin\S3Launcher.exe", vbMinimizedFocus)
-            ElseIf My.Computer.FileSystem.FileExists(s3 + "\game\bin\S3Launcher.exe") = -1 Then
+            ElseIf My.Computer.FileSystem.FileExists(s3 + "\game\bin\S3Launcher.exe") = True Then
                 Shell(s3 + "\game\bin\S3Launcher.exe", vbMinimizedFocus)
             Else : lb.Items.Add("Could not locate launcher, please do so manually")
             End If
         End If
 
         If btn64.Checked = True Then
-            If My.Computer.FileSystem.FileExists(hels64 + "\game\bin\S3Launcher.exe") = -1 Then
+            If My.Computer.FileSystem.FileExists(hels64 + "\game\bin\S3Launcher.exe") = True Then
                 Shell(hels64 + "\game\bin\S3Launcher.exe", vbMinimizedFocus)
-            ElseIf My.Computer.FileSystem.FileExists(wa64 + "\game\bin\S3Launcher.exe") = -1 Then
+            ElseIf My.Computer.FileSystem.FileExists(wa64 + "\game\bin\S3Launcher.exe") = True Then
                 Shell(wa64 + "\game\bin\S3Launcher.exe", vbMinimizedFocus)
-            ElseIf My.Computer.FileSystem.FileExists(s364 + "\game\bin\S3Launcher.exe") = -1 Then
+            ElseIf My.Computer.FileSystem.FileExists(s364 + "\game\bin\S3Launcher.exe") = True Then
                 Shell(s364 + "\game\bin\S3Launcher.exe", vbMinimizedFocus)
             Else : lb.Items.Add("Could not locate launcher, please do so manually")
             End If
@@ -1174,7 +1171,7 @@ Public Class Form1
         End Try
         ' The header is item 0, so a count of 1 means no log line was added. Either no rtpatch.log
         ' exists or every one found was empty.
-        If lb.Items.Count = CInt(1) Then lb.Items.Add("No patch log could be found within your Temporary files")
+        If lb.Items.Count = 1 Then lb.Items.Add("No patch log could be found within your Temporary files")
     End Sub
 
     Private Sub ComputerSpecsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComputerSpecsToolStripMenuItem.Click
@@ -1182,7 +1179,7 @@ Public Class Form1
         lb.Items.Clear()
         lb.Items.Add("====BEGIN HARDWARE/SETTINGS SPECIFICATIONS====")
         Try
-            If My.Computer.FileSystem.FileExists(My.Computer.FileSystem.SpecialDirectories.MyDocuments + "\Electronic Arts\The Sims 3\DeviceConfig.log") = CInt(True) Then
+            If My.Computer.FileSystem.FileExists(My.Computer.FileSystem.SpecialDirectories.MyDocuments + "\Electronic Arts\The Sims 3\DeviceConfig.log") = True Then
                 sr = New System.IO.StreamReader(My.Computer.FileSystem.SpecialDirectories.MyDocuments + "\Electronic Arts\The Sims 3\DeviceConfig.log")
                 While sr.Peek > -1
                     lb.Items.Add(sr.ReadLine())
@@ -1370,29 +1367,29 @@ Public Class Form1
     ''' </summary>
     Private Sub LaunchTS3ToolStripMenuItem_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LaunchTS3ToolStripMenuItem.Click
         ' enable mods folder if present for any version of ts3
-        If My.Computer.FileSystem.DirectoryExists(s3 + "\Mods_Disabled") = CInt(True) Then
+        If My.Computer.FileSystem.DirectoryExists(s3 + "\Mods_Disabled") = True Then
             On Error Resume Next
             ' RenameDirectory takes only the new name, so the folder stays in the same install
             ' directory. It throws if a "Mods" folder already exists, and Resume Next skips that.
             My.Computer.FileSystem.RenameDirectory(s3 + "\Mods_Disabled", "Mods")
         End If
-        If My.Computer.FileSystem.DirectoryExists(wa + "\Mods_Disabled") = CInt(True) Then
+        If My.Computer.FileSystem.DirectoryExists(wa + "\Mods_Disabled") = True Then
             On Error Resume Next
             My.Computer.FileSystem.RenameDirectory(wa + "\Mods_Disabled", "Mods")
         End If
-        If My.Computer.FileSystem.DirectoryExists(s364 + "\Mods_Disabled") = CInt(True) Then
+        If My.Computer.FileSystem.DirectoryExists(s364 + "\Mods_Disabled") = True Then
             On Error Resume Next
             My.Computer.FileSystem.RenameDirectory(s364 + "\Mods_Disabled", "Mods")
         End If
-        If My.Computer.FileSystem.DirectoryExists(wa64 + "\Mods_Disabled") = CInt(True) Then
+        If My.Computer.FileSystem.DirectoryExists(wa64 + "\Mods_Disabled") = True Then
             On Error Resume Next
             My.Computer.FileSystem.RenameDirectory(wa64 + "\Mods_Disabled", "Mods")
         End If
-        If My.Computer.FileSystem.DirectoryExists(hels64 + "\Mods_Disabled") = CInt(True) Then
+        If My.Computer.FileSystem.DirectoryExists(hels64 + "\Mods_Disabled") = True Then
             On Error Resume Next
             My.Computer.FileSystem.RenameDirectory(hels64 + "\Mods_Disabled", "Mods")
         End If
-        If My.Computer.FileSystem.DirectoryExists(hels + "\Mods_Disabled") = CInt(True) Then
+        If My.Computer.FileSystem.DirectoryExists(hels + "\Mods_Disabled") = True Then
             On Error Resume Next
             My.Computer.FileSystem.RenameDirectory(hels + "\Mods_Disabled", "Mods")
         End If
@@ -1400,11 +1397,11 @@ Public Class Form1
 
             ' TS3.exe is started directly, without the launcher. The first one found is used, in
             ' the order HELS, WA, base game, and nothing is shown when none exists.
-            If My.Computer.FileSystem.FileExists(hels + "\game\bin\TS3.exe") = -1 Then
+            If My.Computer.FileSystem.FileExists(hels + "\game\bin\TS3.exe") = True Then
                 Shell(hels + "\game\bin\TS3.exe", vbMinimizedFocus)
-            ElseIf My.Computer.FileSystem.FileExists(wa + "\game\bin\TS3.exe") = -1 Then
+            ElseIf My.Computer.FileSystem.FileExists(wa + "\game\bin\TS3.exe") = True Then
                 Shell(wa + "\game\bin\TS3.exe", vbMinimizedFocus)
-            ElseIf My.Computer.FileSystem.FileExists(s3 + "\game\bin\TS3.exe") = -1 Then
+            ElseIf My.Computer.FileSystem.FileExists(s3 + "\game\bin\TS3.exe") = True Then
                 Shell(s3 + "\game\bin\TS3.exe", vbMinimizedFocus)
 
             End If
@@ -1412,11 +1409,11 @@ Public Class Form1
 
         If btn64.Checked = True Then
 
-            If My.Computer.FileSystem.FileExists(hels64 + "\game\bin\TS3.exe") = -1 Then
+            If My.Computer.FileSystem.FileExists(hels64 + "\game\bin\TS3.exe") = True Then
                 Shell(hels64 + "\game\bin\TS3.exe", vbMinimizedFocus)
-            ElseIf My.Computer.FileSystem.FileExists(wa64 + "\game\bin\TS3.exe") = -1 Then
+            ElseIf My.Computer.FileSystem.FileExists(wa64 + "\game\bin\TS3.exe") = True Then
                 Shell(wa64 + "\game\bin\TS3.exe", vbMinimizedFocus)
-            ElseIf My.Computer.FileSystem.FileExists(s364 + "\game\bin\TS3.exe") = -1 Then
+            ElseIf My.Computer.FileSystem.FileExists(s364 + "\game\bin\TS3.exe") = True Then
                 Shell(s364 + "\game\bin\TS3.exe", vbMinimizedFocus)
             End If
         End If
@@ -1428,34 +1425,34 @@ Public Class Form1
         ' The list is not cleared first. patcher is set checked so that the cache cleaner appends
         ' below this line.
         lb.Items.Add("Attempting to run TS3 in 'Safe Mode'")
-        patcher.Checked = 1
+        patcher.Checked = True
         ClearCachesToolStripMenuItem.PerformClick()
         lb.Items.Add("Disabling all mods...")
 
 
         ' Renamed rather than moved, so Normal Mode can restore each folder in place.
-        If My.Computer.FileSystem.DirectoryExists(s3 + "\Mods") = CInt(True) Then
+        If My.Computer.FileSystem.DirectoryExists(s3 + "\Mods") = True Then
             On Error Resume Next
             My.Computer.FileSystem.RenameDirectory(s3 + "\Mods", "Mods_Disabled")
         End If
-        If My.Computer.FileSystem.DirectoryExists(wa + "\Mods") = CInt(True) Then
+        If My.Computer.FileSystem.DirectoryExists(wa + "\Mods") = True Then
             On Error Resume Next
             My.Computer.FileSystem.RenameDirectory(wa + "\Mods", "Mods_Disabled")
 
         End If
-        If My.Computer.FileSystem.DirectoryExists(s364 + "\Mods") = CInt(True) Then
+        If My.Computer.FileSystem.DirectoryExists(s364 + "\Mods") = True Then
             On Error Resume Next
             My.Computer.FileSystem.RenameDirectory(s364 + "\Mods", "Mods_Disabled")
         End If
-        If My.Computer.FileSystem.DirectoryExists(wa64 + "\Mods") = CInt(True) Then
+        If My.Computer.FileSystem.DirectoryExists(wa64 + "\Mods") = True Then
             On Error Resume Next
             My.Computer.FileSystem.RenameDirectory(wa64 + "\Mods", "Mods_Disabled")
         End If
-        If My.Computer.FileSystem.DirectoryExists(hels + "\Mods") = CInt(True) Then
+        If My.Computer.FileSystem.DirectoryExists(hels + "\Mods") = True Then
             On Error Resume Next
             My.Computer.FileSystem.RenameDirectory(hels + "\Mods", "Mods_Disabled")
         End If
-        If My.Computer.FileSystem.DirectoryExists(hels64 + "\Mods") = CInt(True) Then
+        If My.Computer.FileSystem.DirectoryExists(hels64 + "\Mods") = True Then
             On Error Resume Next
             My.Computer.FileSystem.RenameDirectory(hels64 + "\Mods", "Mods_Disabled")
         End If
@@ -1463,11 +1460,11 @@ Public Class Form1
         MsgBox("Your Mod folders have been renamed to ""Mods_Disabled,"" Run The Sims 3 Normally from the S3RU menu to re-enable your mods. The Sims 3 will now run in safe mode.")
         If btn32.Checked = True Then
 
-            If My.Computer.FileSystem.FileExists(hels + "\game\bin\TS3.exe") = -1 Then
+            If My.Computer.FileSystem.FileExists(hels + "\game\bin\TS3.exe") = True Then
                 Shell(hels + "\game\bin\TS3.exe", vbMinimizedFocus)
-            ElseIf My.Computer.FileSystem.FileExists(wa + "\game\bin\TS3.exe") = -1 Then
+            ElseIf My.Computer.FileSystem.FileExists(wa + "\game\bin\TS3.exe") = True Then
                 Shell(wa + "\game\bin\TS3.exe", vbMinimizedFocus)
-            ElseIf My.Computer.FileSystem.FileExists(s3 + "\game\bin\TS3.exe") = -1 Then
+            ElseIf My.Computer.FileSystem.FileExists(s3 + "\game\bin\TS3.exe") = True Then
                 Shell(s3 + "\game\bin\TS3.exe", vbMinimizedFocus)
 
             End If
@@ -1475,11 +1472,11 @@ Public Class Form1
 
         If btn64.Checked = True Then
 
-            If My.Computer.FileSystem.FileExists(hels64 + "\game\bin\TS3.exe") = -1 Then
+            If My.Computer.FileSystem.FileExists(hels64 + "\game\bin\TS3.exe") = True Then
                 Shell(hels64 + "\game\bin\TS3.exe", vbMinimizedFocus)
-            ElseIf My.Computer.FileSystem.FileExists(wa64 + "\game\bin\TS3.exe") = -1 Then
+            ElseIf My.Computer.FileSystem.FileExists(wa64 + "\game\bin\TS3.exe") = True Then
                 Shell(wa64 + "\game\bin\TS3.exe", vbMinimizedFocus)
-            ElseIf My.Computer.FileSystem.FileExists(s364 + "\game\bin\TS3.exe") = -1 Then
+            ElseIf My.Computer.FileSystem.FileExists(s364 + "\game\bin\TS3.exe") = True Then
                 Shell(s364 + "\game\bin\TS3.exe", vbMinimizedFocus)
             End If
         End If
